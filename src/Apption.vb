@@ -16,12 +16,12 @@ Public Class Apption
             Try
                 app = GetObject(, "AutoCAD.Application")
             Catch
-                If CreateNew Then
-                    Try
-                        app = CreateObject("AutoCAD.Application")
-                    Catch
-                    End Try
-                End If
+            End Try
+        End If
+        If app Is Nothing AndAlso CreateNew Then
+            Try
+                app = CreateObject("AutoCAD.Application")
+            Catch
             End Try
         End If
         If app Is Nothing Then
