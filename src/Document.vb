@@ -279,7 +279,7 @@ err1:
                         tag2 = Not tag2
                         pos += 8
                     Next
-                    Dim e = AddPolyline(pts)
+                    Dim e = AddLightWeightPolyline(pts)
                     e.ConstantWidth = pw
                     If tag Then
                         e.Closed = True
