@@ -240,14 +240,14 @@ err1:
                     ' Layout: height double at 1, then three names, each a length byte followed by
                     ' that many bytes of UTF-16, so every length must be even and at most 255.
                     Dim pos As Integer = 9
-                    Dim lenght As Integer = bys(pos)
-                    Dim strName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, lenght)
-                    pos += lenght + 1
-                    lenght = bys(pos)
-                    Dim fontName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, lenght)
-                    pos += lenght + 1
-                    lenght = bys(pos)
-                    Dim bigfontName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, lenght)
+                    Dim length As Integer = bys(pos)
+                    Dim strName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, length)
+                    pos += length + 1
+                    length = bys(pos)
+                    Dim fontName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, length)
+                    pos += length + 1
+                    length = bys(pos)
+                    Dim bigfontName As String = System.Text.Encoding.Unicode.GetString(bys, pos + 1, length)
                     Dim ts As TextStyle = AddTextStyle(strName)
                     ts.Height = height
                     ts.FontFile = fontName
