@@ -262,26 +262,26 @@ err1:
                     Dim e = AddLine(sptx, spty, eptx, epty)
                     e.Color = colorint
                 Case 11, 21
-                    Dim tag = bys(1) <> 0   '是否闭合
+                    Dim closed = bys(1) <> 0   '是否闭合
                     Dim pw = System.BitConverter.ToDouble(bys, 2)
                     ' Coordinates fill the record after the 10-byte head (type, closed flag, width
                     ' double); the result is the last array index. Example: a 42-byte record gives
                     ' (42-10)/8-1 = 3, so four doubles, i.e. two x,y vertices.
-                    Dim cnt = CInt((bys.Length - 10) / 8 - 1)
-                    Dim pts(cnt) As Double
+                    Dim lastIndex = CInt((bys.Length - 10) / 8 - 1)
+                    Dim pts(lastIndex) As Double
                     Dim pos As Integer = 10
                     ' Values alternate x, y, x, y, so x gets inX and y gets inY; this needs the
                     ' coordinate bytes to be x,y pairs with no z.
-                    Dim tag2 As Boolean = True 'xy的标记
-                    For i As Integer = 0 To cnt
+                    Dim isX As Boolean = True 'xy的标记
+                    For i As Integer = 0 To lastIndex
                         pts(i) = System.BitConverter.ToDouble(bys, pos)
-                        pts(i) += If(tag2, inX, inY)
-                        tag2 = Not tag2
+                        pts(i) += If(isX, inX, inY)
+                        isX = Not isX
                         pos += 8
                     Next
                     Dim e = AddLightWeightPolyline(pts)
                     e.ConstantWidth = pw
-                    If tag Then
+                    If closed Then
                         e.Closed = True
                     End If
                     e.Color = colorint
