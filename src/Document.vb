@@ -76,7 +76,7 @@ err1:
 
     End Function
 
-    '添加直线    1
+    '添加直线
     Public Shared Function AddLine(ByVal Spt As Double(), ByVal Ept As Double()) As Entity
         Dim res = CadObj.ModelSpace.AddLine(Spt, Ept)
         Return New Entity(res)
@@ -94,7 +94,7 @@ err1:
         Dim res = CadObj.ModelSpace.AddLine(spt, ept)
         Return New Entity(res)
     End Function
-    '添加文字 2
+    '添加文字
     Public Shared Function AddText(ByVal Text As String, ByVal pt As Double(), ByVal H As Double) As Entity
         Dim res = CadObj.ModelSpace.AddText(Text, pt, H)
         Return New Entity(res)
@@ -107,13 +107,13 @@ err1:
         Dim res = CadObj.ModelSpace.AddText(txt, pt, H)
         Return New Entity(res)
     End Function
-    '添加轻量多线段 3
+    '添加轻量多线段
     '其中包含宽度等内容
     Public Shared Function AddLightWeightPolyline(ByVal pts As Double()) As Entity
         Dim res = CadObj.ModelSpace.AddLightWeightPolyline(pts)
         Return New Entity(res)
     End Function
-    '添加轻量多线段 3
+    '添加轻量多线段
     '其中包含宽度等内容
     Public Shared Function AddLightWeightPolyline(ByVal pts As List(Of Double())) As Entity
         ' Only x and y of each point are kept; a z value is dropped, giving a flat x,y,x,y array.
@@ -125,12 +125,12 @@ err1:
         Dim res = CadObj.ModelSpace.AddLightWeightPolyline(resPts.ToArray)
         Return New Entity(res)
     End Function
-    '添加圆弧  4
+    '添加圆弧
     Public Shared Function AddArc(ByVal Center As Double(), ByVal Radius As Double, ByVal StartAngle As Double, ByVal EndAngle As Double) As Entity
         Dim res = CadObj.ModelSpace.AddArc(Center, Radius, StartAngle, EndAngle)
         Return New Entity(res)
     End Function
-    '添加圆 5
+    '添加圆
     Public Shared Function AddCircle(ByVal X As Double, ByVal Y As Double, ByVal R As Double) As Entity
         Dim pt(2) As Double
         pt(0) = X
@@ -139,12 +139,12 @@ err1:
         Dim res = CadObj.ModelSpace.AddCircle(pt, R)
         Return New Entity(res)
     End Function
-    '添加内对齐标注  6
+    '添加内对齐标注
     Public Shared Function AddDimAligned(ByVal ExtLine1Point As Double(), ByVal ExtLine2Point As Double(), ByVal TextPosition As Double()) As Entity
         Dim res = CadObj.ModelSpace.AddDimAligned(ExtLine1Point, ExtLine2Point, TextPosition)
         Return New Entity(res)
     End Function
-    '添加旋转标注 7 对角线要起文字的作用
+    '添加旋转标注 对角线要起文字的作用
     Public Shared Function AddDimRotated(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double) As Entity
         Dim pt1(2) As Double
         pt1(0) = x1
@@ -164,12 +164,11 @@ err1:
         res.style = 0
         Return New Entity(res)
     End Function
-    '插入块参照 8
+    '插入块参照
     Public Shared Function InsertBlock(ByVal InsertionPoint As Double(), ByVal Name As String, ByVal Xscale As Double, ByVal Yscale As Double, ByVal ZScale As Double, ByVal Rotation As Double) As Entity
         Dim res = CadObj.ModelSpace.InsertBlock(InsertionPoint, Name, Xscale, Yscale, ZScale, Rotation)
         Return New Entity(res)
     End Function
-    'AddPolyline 9
     Public Shared Function AddPolyline(ByVal ParamArray pts As Double()) As Entity
         Dim res = CadObj.ModelSpace.AddPolyline(pts)
         Return New Entity(res)
@@ -319,7 +318,6 @@ err1:
                     ' Rotation and the settings below are not shifted; only the three points take
                     ' the offset.
                     Dim rotation = System.BitConverter.ToDouble(bys, 49)
-                    '新增的
                     Dim dimStyle = System.BitConverter.ToInt32(bys, 57)
                     Dim dimTextStyle = System.BitConverter.ToInt32(bys, 61)
                     Dim arrowFirsthead = System.BitConverter.ToInt32(bys, 65)
@@ -328,7 +326,6 @@ err1:
                     Dim TextGap = System.BitConverter.ToInt32(bys, 77)
                     Dim e = AddDimRotated(x1, y1, x2, y2, x3, y3)
                     e.Color = colorint
-                    '新增的
                     e.CadObj.Rotation = rotation
                     e.CadObj.FirstArrow = arrowFirsthead
                     e.CadObj.Arrowhead1Type = arrowFirsthead
